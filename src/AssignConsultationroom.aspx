@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="AssignConsultationroom.aspx.vb" Inherits="OP_AssignConsultationroom" EnableSessionState="True"  %>
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="AssignConsultationroom.aspx.vb" Inherits="OP_AssignConsultationroom" EnableSessionState="True"  %>
 
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 
@@ -62,7 +62,7 @@
 
         
  <div id="divAppSelector" runat="server">
-        <li id="arrivedbtn" runat="server" style="margin-left: -3%;    margin-top: 14px;
+        <li id="arrivedbtn" runat="server" style="margin-top: 14px;
     background-color: rgb(0, 0, 0);
     color: rgb(255, 255, 255);
     MARGIN-LEFT: -16PX;"><a href='#tab1' style="    MARGIN-LEFT: -23PX;

@@ -2,7 +2,7 @@ Option Strict On
 Option Explicit On
 
 
-Partial Class OP_AssignConsultationroom
+Partial Public Class OP_AssignConsultationroom
 
     '''<summary>
     '''Scriptmanager1 control.

@@ -1,0 +1,2 @@
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="AppointmentList.vb" Inherits="OP_AppointmentList" %>
+<% Show("Arrived", "assignRoom") %>
