@@ -12,6 +12,7 @@ Partial Class OP_AssignConsultationroom
     <WebMethod()> _
     Public Shared Function assignRoom(ByVal rcode As String, ByVal pcode As String, ByVal vscode As String, ByVal dcode As String) As String
         Try
+            If Current.Session("UserCode") Is Nothing Then Throw New UnauthorizedAccessException
             Dim AssignroomDto As New AssignroomDto
             Dim objBLL As New OpConsultBLL
             AssignroomDto.uscode = Current.Session("UserCode")
@@ -32,6 +33,7 @@ Partial Class OP_AssignConsultationroom
     <WebMethod()> _
     Public Shared Function assignRoomconsulted(ByVal rcode As String, ByVal pcode As String, ByVal vscode As String, ByVal dcode As String) As String
         Try
+            If Current.Session("UserCode") Is Nothing Then Throw New UnauthorizedAccessException
             Dim AssignroomDto As New AssignroomDto
             Dim objBLL As New OpConsultBLL
             Dim check As String

@@ -3,7 +3,6 @@ Imports System.Text.RegularExpressions
 Imports Npgsql
 Imports Xunit
 
-' Runs against the site that "./run test" starts.
 Public Class PageTests
     ReadOnly Client As New HttpClient(New HttpClientHandler With {.AllowAutoRedirect = False}) With {.BaseAddress = New Uri(Environment.GetEnvironmentVariable("BASE_URL") & "src/")}
     ReadOnly Hospital As String = Guid.NewGuid().ToString("N")
