@@ -1,4 +1,3 @@
-Imports System.Web.Services.WebMethod
 Imports System.Web.HttpContext
 Imports Cylaza.Mediware.CAS.Domain
 Imports System.Web.Services
